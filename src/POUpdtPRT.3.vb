@@ -12,6 +12,11 @@ Partial Public Class POUpdtPRT
     ''' </summary>
     Private CurRec As VariantType
     Private AddMode As VariantType
+    Private ActiInit As VariantType
+    ''' <summary>
+    ''' The date a new document starts with: today at load, then the date of the last one saved.
+    ''' </summary>
+    Private mCurrDate As Date
     ''' <summary>
     ''' Counts failed cancellations; while it is above zero, cmdDel stops before asking anything.
     ''' </summary>

@@ -491,7 +491,7 @@ Partial Public Class POUpdtPRT
         End If
     End Sub
 
-    Private Sub invdisca_TextChanged(sender As Object, e As System.EventArgs)
+    Private Sub invdisca_TextChanged(sender As Object, e As System.EventArgs) Handles invdisca.TextChanged
         If AddMode >= 1 Then
             RefrTotal()
         End If
