@@ -101,8 +101,7 @@ Partial Public Class POUpdtPRT
             packsize.Text = Val(dtList.Rows(0)("packsize"))
         End If
         If IsDBNull(dtList.Rows(0)("measunit")) = False Then
-            ' measunit goes through Val, so it always shows a number, and 0 for text.
-            measunit.Text = Val(dtList.Rows(0)("measunit"))
+            measunit.Text = Trim(dtList.Rows(0)("measunit"))
         End If
         If IsDBNull(dtList.Rows(0)("pkngunit")) = False Then
             pkngunit.Text = Trim(dtList.Rows(0)("pkngunit"))

@@ -44,6 +44,38 @@ Public Module TestHelpers
         Application.DoEvents()
         Return form
     End Function
+
+    ''' <summary>Types text into a grid cell as a user does: select it, edit, leave it.</summary>
+    Public Sub TypeCell(ByVal grid As DataGridView, ByVal row As Integer, ByVal column As String, ByVal text As String)
+        grid.CurrentCell = grid.Rows(row).Cells(column)
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = text
+        grid.EndEdit()
+    End Sub
+
+    ''' <summary>Raises a control's protected event method (OnClick, OnKeyDown, ...).</summary>
+    Public Sub Raise(ByVal control As Control, ByVal method As String, ByVal args As EventArgs)
+        control.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {args.GetType()}, Nothing).Invoke(control, {args})
+    End Sub
+
+    ''' <summary>A dialog answer: picks the row whose first column is code in a lookup or finder, then clicks its OK/Proceed.</summary>
+    Public Function Pick(ByVal code As String) As Action(Of Form)
+        Return Sub(dialog)
+                   Dim grid As DataGridView = dialog.Controls.Find("HelpGrid", True).Concat(dialog.Controls.Find("FindGrid", True)).First()
+                   grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = code).Cells(0)
+                   CType(dialog.Controls.Find("HelpOK", True).Concat(dialog.Controls.Find("FindNow", True)).First(), Button).PerformClick()
+               End Sub
+    End Function
+End Module
+
+''' <summary>Two branches, vendors, stores (one without prefix) and two items with their item control account.</summary>
+Public Module Seed
+    Public ReadOnly Masters() As String = {
+        "insert into adsetup values (1,'Head Office'),(2,'City Branch')",
+        "insert into glaccts (brancode,acctcode,acctdesc,telno) values (1,'V001','Acme Traders','555-0101'),(1,'V002','Beta Supplies','555-0102'),(2,'V009','Branch Two Vendor','555-0109')",
+        "insert into icloca values (1,1,'Main Store','MS',0,0),(1,2,'No Prefix Store',null,0,0),(2,3,'City Store','CS',0,0)",
+        "insert into icitemctrl (ctrlcode,purccode) values (1,'P100')",
+        "insert into icitems values (1001,'Widget',12,'CTN','PCS',17,2.5,null,1,0,0),(1002,'Gadget',6,'BOX','PCS',17,10,null,1,0,0)"}
 End Module
 
 ''' <summary>
