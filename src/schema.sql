@@ -54,5 +54,5 @@ create table gltran (brancode int, vochtype varchar(10), vochno varchar(30), voc
 create table gltranlink (brancode int, vochtype varchar(10), vochno varchar(30), vochdate date, tranno int,
   dracctcode varchar(20), cracctcode varchar(20), dramount double, cramount double, drremarks varchar(255),
   crremarks varchar(255), drremarksm varchar(255), crremarksm varchar(255), refno varchar(50), ictranno int,
-  itemcode int, itemdesc varchar(200), qty double, pctrcode varchar(20), pctrdesc varchar(100),
+  itemcode varchar(20), itemdesc varchar(200), qty double, pctrcode varchar(20), pctrdesc varchar(100),
   trantype varchar(20), iscancel int default 0);
