@@ -118,6 +118,7 @@ Partial Public Class POUpdtPRT
             ' called.
             If Len(Trim(xCode)) > 0 Then
                 brancode.Text = xCode
+                BindLocations()
                 InitReco()
             End If
         End If
@@ -507,7 +508,7 @@ Partial Public Class POUpdtPRT
         ActiForm()
     End Sub
 
-    Private Sub cmdViewUnInvoiced_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdViewUnInvoiced_Click(sender As System.Object, e As System.EventArgs) Handles cmdFind.Click
         TabControl1.SelectedTab = TabPage1
         ' The flag is cleared before the dialog opens. A selection left over from an earlier
         ' lookup can't be read as this one.
