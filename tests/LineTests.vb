@@ -1,15 +1,4 @@
 Public Class LineTests
-    Private Function NewReturnWithLine(ByVal form As POUpdtPRT) As DataGridView
-        form.cmdNew.PerformClick()
-        form.BAdd1.PerformClick()
-        Dim grid = form.DataGridView1
-        TypeCell(grid, 0, "itemcode", "1001")
-        TypeCell(grid, 0, "qtyc", "3")
-        TypeCell(grid, 0, "qtyp", "5")
-        TypeCell(grid, 0, "discpct", "10")
-        Return grid
-    End Function
-
     <Fact>
     Public Sub ItemEntryFillsTheLineAndTotals()
         ResetDatabase(Seed.Masters)

@@ -1,16 +1,10 @@
 Public Class SaveTests
     ''' <summary>New return in store 1 for V001 with lines 1001 (3 packs 5 loose, 10%) and 1002 (2 loose), cartage 30.</summary>
     Private Function EnterReturn(ByVal form As POUpdtPRT, Optional ByVal vendor As String = "V001") As DataGridView
-        form.cmdNew.PerformClick()
+        Dim grid = NewReturnWithLine(form)
         form.locadesc.SelectedIndex = 0
         form.corrcode.Text = vendor
         form.remarks.Text = "damaged"
-        Dim grid = form.DataGridView1
-        form.BAdd1.PerformClick()
-        TypeCell(grid, 0, "itemcode", "1001")
-        TypeCell(grid, 0, "qtyc", "3")
-        TypeCell(grid, 0, "qtyp", "5")
-        TypeCell(grid, 0, "discpct", "10")
         form.BAdd1.PerformClick()
         TypeCell(grid, 1, "itemcode", "1002")
         TypeCell(grid, 1, "qtyp", "2")

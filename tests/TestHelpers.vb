@@ -53,6 +53,18 @@ Public Module TestHelpers
         grid.EndEdit()
     End Sub
 
+    ''' <summary>New return with one line: item 1001, 3 packs and 5 loose, 10% discount.</summary>
+    Public Function NewReturnWithLine(ByVal form As POUpdtPRT) As DataGridView
+        form.cmdNew.PerformClick()
+        form.BAdd1.PerformClick()
+        Dim grid = form.DataGridView1
+        TypeCell(grid, 0, "itemcode", "1001")
+        TypeCell(grid, 0, "qtyc", "3")
+        TypeCell(grid, 0, "qtyp", "5")
+        TypeCell(grid, 0, "discpct", "10")
+        Return grid
+    End Function
+
     ''' <summary>Raises a control's protected event method (OnClick, OnKeyDown, ...).</summary>
     Public Sub Raise(ByVal control As Control, ByVal method As String, ByVal args As EventArgs)
         control.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {args.GetType()}, Nothing).Invoke(control, {args})
