@@ -1,12 +1,13 @@
 #!/usr/bin/env bash
 # Sourced by test.sh and start.sh: installs what is missing from Debian's packages, starts MariaDB
-# on 127.0.0.1:3307 with a data folder of its own (.data/, lower_case_table_names=1) and Xvfb
-# where no display is set. db_create NAME makes a database from src/schema.sql if it is missing.
+# on 127.0.0.1:3307 with a data folder of its own (.data/, lower_case_table_names=1) and Xvfb with a
+# window manager where no display is set. db_create NAME makes a database from src/schema.sql if it
+# is missing.
 set -e
 root=$(cd "$(dirname "${BASH_SOURCE[0]}")/.." && pwd)
 need=""
 # mono-devel brings the facades (netstandard.dll) the test host needs.
-for p in mono-runtime mono-devel libmono-system-windows-forms4.0-cil libmono-system-data4.0-cil mariadb-server xvfb; do
+for p in mono-runtime mono-devel libmono-system-windows-forms4.0-cil libmono-system-data4.0-cil mariadb-server xvfb matchbox-window-manager; do
   dpkg -s "$p" >/dev/null 2>&1 || need="$need $p"
 done
 if [ -n "$need" ]; then
@@ -35,5 +36,7 @@ if [ -z "${DISPLAY:-}" ]; then
   Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &
   export DISPLAY=:99
   sleep 1
+  # Mono's SendKeys (Enter's {tab}) goes to the window the window manager marks active.
+  matchbox-window-manager -use_titlebar no >/dev/null 2>&1 &
 fi
 export MONO_IOMAP=all

@@ -10,9 +10,16 @@ Public Class StartTests
             Assert.False(form.cmdSav.Enabled Or form.cmdRev.Enabled Or form.cmdEdt.Enabled Or form.cmdDel.Enabled Or form.cmdPrvw.Enabled Or form.cmdPrnt.Enabled)
             Assert.False(form.cmdSwBranch.Visible)
             form.cmdNew.PerformClick()
-            form.corrcode.Focus()
-            Dim enter = Message.Create(form.corrcode.Handle, &H100, New IntPtr(Keys.Enter), IntPtr.Zero)
-            Assert.True(form.GetType().GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form, {enter, Keys.Enter}))
+            ' Enter in a text box moves to the next field; keys pass ProcessCmdKey only in the
+            ' program's message loop (Application.Run), not in DoEvents.
+            form.refno.Focus()
+            SendKeys.Send("{ENTER}")
+            Dim loopRun As New ApplicationContext
+            Using stopper As New Timer With {.Interval = 300, .Enabled = True}
+                AddHandler stopper.Tick, Sub() loopRun.ExitThread()
+                Application.Run(loopRun)
+            End Using
+            Assert.Same(form.remarks, form.ActiveControl)
         End Using
     End Sub
 
