@@ -302,8 +302,7 @@ Public Class POFindPORs
             Dim sPONUmber As String = Trim(tmpFG.CurrentRow.Cells("PONumber").Value)
 
             If IsDBNull(tmpFG.CurrentRow.Cells("Selected").Value) Then
-                SelectedPOs.Text = Trim(Replace(SelectedPOs.Text, sPONUmber & ",", "", 1))
-                SelectedPOs.Text = Trim(Replace(SelectedPOs.Text, sPONUmber, "", 1))
+                SelectedPOs.Text = String.Join(",", Split(Trim(SelectedPOs.Text), ",").Where(Function(s) s <> sPONUmber))
             Else
                 Dim chckvalue As VariantType = CInt(tmpFG.CurrentRow.Cells("Selected").Value)
 
@@ -311,7 +310,7 @@ Public Class POFindPORs
                 ' ticked.
                 If Val(tmpFG.CurrentRow.Cells("Selected").Value) >= 1 Then
                     ' A number already in the list is not added a second time.
-                    If Trim(SelectedPOs.Text).Contains(sPONUmber) Then
+                    If Split(Trim(SelectedPOs.Text), ",").Contains(sPONUmber) Then
                     Else
                         If Len(Trim(SelectedPOs.Text)) > 0 Then
                             SelectedPOs.Text = Trim(SelectedPOs.Text) & "," & sPONUmber
@@ -320,8 +319,7 @@ Public Class POFindPORs
                         End If
                     End If
                 Else
-                    SelectedPOs.Text = Trim(Replace(SelectedPOs.Text, sPONUmber & ",", "", 1))
-                    SelectedPOs.Text = Trim(Replace(SelectedPOs.Text, sPONUmber, "", 1))
+                    SelectedPOs.Text = String.Join(",", Split(Trim(SelectedPOs.Text), ",").Where(Function(s) s <> sPONUmber))
                 End If
             End If
         End If

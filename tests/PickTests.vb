@@ -66,6 +66,27 @@ Public Class PickTests
     End Sub
 
     <Fact>
+    Public Sub TickingAndUntickingKeepsTheListExact()
+        ResetDatabase(Orders.Concat({"insert into glmast (brancode,vochtype,vochno,corrcode,iscancel) values (1,'POR','P-10','V001',0)"}).ToArray())
+        Dim lists As New List(Of String)
+        Dim clicks As Action(Of Form) = Sub(f)
+                                            Dim grid As DataGridView = f.Controls.Find("FindGrid", True)(0)
+                                            For Each click As String In {"P-100:1", "P-10:1", "P-200:1", "P-200:0", "P-10:0"}
+                                                Dim row = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("PONumber").Value) = click.Split(":"c)(0))
+                                                grid.CurrentCell = row.Cells("Selected")
+                                                row.Cells("Selected").Value = Val(click.Split(":"c)(1))
+                                                lists.Add(f.Controls.Find("SelectedPOs", True)(0).Text)
+                                            Next
+                                            f.Close()
+                                        End Sub
+        Using form = OpenForm(), dialogs As New Dialogs(clicks)
+            form.cmdNew.PerformClick()
+            form.pickPOR.PerformClick()
+        End Using
+        Assert.Equal({"P-100", "P-100,P-10", "P-100,P-10,P-200", "P-100,P-10", "P-100"}, lists)
+    End Sub
+
+    <Fact>
     Public Sub AnsweringNoPicksNothing()
         ResetDatabase(Orders)
         Using form = OpenForm(), dialogs As New Dialogs(Tick("P-100"), DialogResult.No)
