@@ -55,8 +55,8 @@ Public Module DBFunctions
     End Function
 
     ''' <summary>Whether a row of the table matches the where clause.</summary>
-    Public Function check_tranexist(ByVal sType As String, ByVal sConnStr As String, ByVal sTable As String, ByVal sWhere As String) As Boolean
-        Return getdata(sType, sConnStr, "select 1 from " & sTable & " where " & sWhere & " limit 1").Rows.Count > 0
+    Public Function check_tranexist(ByVal sType As String, ByVal sConnStr As String, ByVal sTable As String, ByVal sWhere As String, ByVal ParamArray values() As Object) As Boolean
+        Return getdata(sType, sConnStr, "select 1 from " & sTable & " where " & sWhere & " limit 1", values).Rows.Count > 0
     End Function
 
     Public Function calcDiv(ByVal dividend As Double, ByVal divisor As Double) As Double

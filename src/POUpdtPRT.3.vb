@@ -211,7 +211,7 @@ Partial Public Class POUpdtPRT
                     mQuery = "Update glmast" & sYearTag & " set "
                     mQuery = mQuery + "iscancel=1,"
                     mQuery = mQuery + "cancuser='" & SqlQuote(sUserId) & "',"
-                    mQuery = mQuery + "cancdate='" & Format(Now, "yyyy/MM/dd hh:mm") & "' "
+                    mQuery = mQuery + "cancdate='" & Format(Now, "yyyy/MM/dd HH:mm") & "' "
                     mQuery = mQuery + "Where vochtype='" & SqlQuote(vochtype.Text) & "' "
                     mQuery = mQuery + "and vochno='" & SqlQuote(vochno.Text) & "' "
                     mQuery = mQuery + "and brancode=" & Val(brancode.Text) & " "
@@ -238,8 +238,8 @@ Partial Public Class POUpdtPRT
                     mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                 End If
 
-                ' Runs whether or not an update failed above.
-                ADGLLink.RemoveGLLink(brancode.Text, vochtype.Text, vochno.Text)
+                ' Runs only when every update above succeeded.
+                If Len(Trim(mErrMessage)) <= 0 Then ADGLLink.RemoveGLLink(brancode.Text, vochtype.Text, vochno.Text)
 
                 If Len(Trim(mErrMessage)) > 0 Then
                     misErrors = misErrors + 1

@@ -85,18 +85,18 @@ Partial Public Class POUpdtPRT
             vochno.Text = ChckOEVno(Val(brancode.Text), vochtype.Text, Format(vochdate.Value, "yy"), Trim(locaprefix.Text))
         End If
         mQuery = "brancode=" & Val(brancode.Text) & " and  vochtype='" & Trim(vochtype.Text) & "' "
-        mQuery = mQuery & "and vochno='" & Trim(vochno.Text) & "' "
+        mQuery = mQuery & "and vochno=@p0 "
 
-        If check_tranexist(dsnCompType, dsnCompStr, "glmast", mQuery) Then
+        If check_tranexist(dsnCompType, dsnCompStr, "glmast" & sYearTag, mQuery, Trim(vochno.Text)) Then
         Else
-            mQuery = "Insert Into glmast(brancode,vochtype,vochno,"
+            mQuery = "Insert Into glmast" & sYearTag & "(brancode,vochtype,vochno,"
             mQuery = mQuery & "iscancel,cancuser,cancdate,entruser,entrdate,docstatus) "
             mQuery = mQuery & "Values(" & Val(brancode.Text) & ",'" & vochtype.Text & "',"
-            mQuery = mQuery & "'" & Trim(vochno.Text) & "',"
+            mQuery = mQuery & "@p0,"
             mQuery = mQuery & "0,'','','" & sUserId & "','" & Format(Now, "yyyyMMdd HH:mm") & "','OPEN'"
             mQuery = mQuery & ")"
 
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, Trim(vochno.Text))
             If Len(Trim(mErrMessage)) > 0 Then
                 MsgBox(mQuery & " - " & mErrMessage)
                 Exit Sub
@@ -127,9 +127,9 @@ Partial Public Class POUpdtPRT
             mQuery = mQuery & "iscancel=0,cancuser='',cancdate=null,"
             mQuery = mQuery & "updtuser='" & sUserId & "',"
             mQuery = mQuery & "updtdate='" & Format(Now, "yyyy/MM/dd HH:mm") & "' where "
-            mQuery = mQuery & "brancode=" & Val(brancode.Text) & " and vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
+            mQuery = mQuery & "brancode=" & Val(brancode.Text) & " and vochtype='" & vochtype.Text & "' and vochno=@p0 "
 
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochno.Text)
             If Len(Trim(mErrMessage)) > 0 Then
                 MsgBox(mErrMessage)
                 Exit Sub
@@ -139,9 +139,9 @@ Partial Public Class POUpdtPRT
 
         If Len(Trim(mErrMessage)) <= 0 Then
 
-            mQuery = "update ictran" & sYearTag & " set iscancel=1 where brancode=" & Val(brancode.Text) & " and vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
+            mQuery = "update ictran" & sYearTag & " set iscancel=1 where brancode=" & Val(brancode.Text) & " and vochtype='" & vochtype.Text & "' and vochno=@p0 "
 
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochno.Text)
             If Len(Trim(mErrMessage)) > 0 Then
                 MsgBox(mErrMessage)
                 Exit Sub
@@ -150,6 +150,7 @@ Partial Public Class POUpdtPRT
         End If
 
         Dim sSq As String = ""
+        Dim sValues As New List(Of Object) From {vochno.Text}
 
         sSq = ""
         If Len(Trim(mErrMessage)) <= 0 Then
@@ -208,7 +209,7 @@ Partial Public Class POUpdtPRT
                                 sSq = sSq & "drqty,dramount,crqty,cramount,"
                                 sSq = sSq & "porno,itemremarks,batchid,"
                                 sSq = sSq & "iscancel) "
-                                sSq = sSq & "Values(" & Val(brancode.Text) & ",'" & vochtype.Text & "','" & vochno.Text & "',"
+                                sSq = sSq & "Values(" & Val(brancode.Text) & ",'" & vochtype.Text & "',@p0,"
                                 sSq = sSq & mtranno & ","
                                 sSq = sSq & "'" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
 
@@ -310,7 +311,8 @@ Partial Public Class POUpdtPRT
                                     sSq = sSq & "'" & Trim(SqlText(DataGridView1.Rows(i).Cells("itemremarks").Value)) & "',"
                                 End If
 
-                                sSq = sSq & "'" & Trim(sValue) & "',"
+                                sValues.Add(Trim(sValue))
+                                sSq = sSq & "@p" & (sValues.Count - 1) & ","
 
                                 sSq = sSq & "0);"
 
@@ -325,7 +327,7 @@ Partial Public Class POUpdtPRT
 
 
         If Len(Trim(mErrMessage)) <= 0 And Len(Trim(sSq)) > 0 Then
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, sSq)
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, sSq, sValues.ToArray())
             If Len(Trim(mErrMessage)) > 0 Then
                 MsgBox(mErrMessage)
                 Exit Sub
@@ -334,9 +336,9 @@ Partial Public Class POUpdtPRT
 
         If Len(Trim(mErrMessage)) <= 0 Then
             mQuery = "Delete From ictran" & sYearTag & " Where iscancel=1 and brancode=" & Val(brancode.Text) & " and "
-            mQuery = mQuery & "vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
+            mQuery = mQuery & "vochtype='" & vochtype.Text & "' and vochno=@p0 "
 
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochno.Text)
             If Len(Trim(mErrMessage)) > 0 Then
                 MsgBox(mErrMessage)
                 Exit Sub
@@ -347,8 +349,8 @@ Partial Public Class POUpdtPRT
         If Len(Trim(mErrMessage)) <= 0 Then
             If Len(Trim(mErrMessage)) <= 0 Then
                 mQuery = "Update ICBatchMast" & sYearTag & " set "
-                mQuery = mQuery & "iscancel=1 Where vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' and brancode=" & Val(brancode.Text) & " "
-                mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+                mQuery = mQuery & "iscancel=1 Where vochtype='" & vochtype.Text & "' and vochno=@p0 and brancode=" & Val(brancode.Text) & " "
+                mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochno.Text)
                 If Len(Trim(mErrMessage)) > 0 Then
                     MsgBox(mErrMessage)
                     Exit Sub
@@ -357,8 +359,8 @@ Partial Public Class POUpdtPRT
 
             If Len(Trim(mErrMessage)) <= 0 Then
                 mQuery = "Update ICBatchTran" & sYearTag & " set "
-                mQuery = mQuery & "iscancel=1 Where vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' and brancode=" & Val(brancode.Text) & " "
-                mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+                mQuery = mQuery & "iscancel=1 Where vochtype='" & vochtype.Text & "' and vochno=@p0 and brancode=" & Val(brancode.Text) & " "
+                mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochno.Text)
                 If Len(Trim(mErrMessage)) > 0 Then
                     MsgBox(mErrMessage)
                     Exit Sub
@@ -370,24 +372,24 @@ Partial Public Class POUpdtPRT
             mQuery = mQuery & "select a.brancode,a.vochtype,a.vochno,a.vochdate,"
             mQuery = mQuery & "a.tranno,a.locacode,a.itemcode,a.batchid,a.qty,a.costrate,a.costamnt,a.iscancel "
             mQuery = mQuery & "From ictran" & sYearTag & " a Where (a.iscancel is null or a.iscancel<=0) and a.brancode=" & Val(brancode.Text) & " and "
-            mQuery = mQuery & "a.vochtype='" & vochtype.Text & "' and a.vochno='" & vochno.Text & "' "
+            mQuery = mQuery & "a.vochtype='" & vochtype.Text & "' and a.vochno=@p0 "
 
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochno.Text)
             If Len(Trim(mErrMessage)) > 0 Then
                 MsgBox(mErrMessage)
                 Exit Sub
             End If
 
             mQuery = "delete from ICBatchMast" & sYearTag & " where iscancel>=1 and "
-            mQuery = mQuery & "brancode=" & Val(brancode.Text) & " and vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mQuery = mQuery & "brancode=" & Val(brancode.Text) & " and vochtype='" & vochtype.Text & "' and vochno=@p0 "
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochno.Text)
             If Len(Trim(mErrMessage)) > 0 Then
                 MsgBox(mErrMessage)
                 Exit Sub
             End If
             mQuery = "delete from ICBatchTran" & sYearTag & " where iscancel>=1 and "
-            mQuery = mQuery & "brancode=" & Val(brancode.Text) & " and vochtype='" & vochtype.Text & "' and vochno='" & vochno.Text & "' "
-            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
+            mQuery = mQuery & "brancode=" & Val(brancode.Text) & " and vochtype='" & vochtype.Text & "' and vochno=@p0 "
+            mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery, vochno.Text)
             If Len(Trim(mErrMessage)) > 0 Then
                 MsgBox(mErrMessage)
                 Exit Sub

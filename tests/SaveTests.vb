@@ -65,6 +65,22 @@ Public Class SaveTests
     End Sub
 
     <Fact>
+    Public Sub SaveTakesANumberWithAQuoteAndTheYearTables()
+        ResetDatabase(Seed.Masters.Concat({"update icloca set locaprefix='O''K' where locacode=1"}).ToArray())
+        Using form = SaveReturn()
+            Assert.Equal("O'K" & Format(Date.Today, "yy") & "-0001", form.vochno.Text)
+            Assert.Equal("1|2|2", Scalar("select concat_ws('|',(select count(*) from glmast where corrcode='V001'),(select count(*) from ictran where iscancel=0),(select count(*) from icbatchmast))"))
+        End Using
+        ResetDatabase(Seed.Masters.Concat({"glaccts", "icitems", "icitemctrl", "glmast", "ictran", "icbatchmast", "icbatchtran", "gltran", "gltranlink"}.Select(Function(t) "create table " & t & "25 like " & t & "; insert into " & t & "25 select * from " & t)).ToArray())
+        Using form = OpenForm(), dialogs As New Dialogs()
+            sYearTag = "25"
+            EnterReturn(form)
+            form.cmdSav.PerformClick()
+            Assert.Equal("0|1|V001|2", Scalar("select concat_ws('|',(select count(*) from glmast),count(*),max(corrcode),(select count(*) from ictran25)) from glmast25"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EditReplacesTheLines()
         ResetDatabase(Seed.Masters)
         Using form = SaveReturn(), dialogs As New Dialogs()
@@ -112,9 +128,21 @@ Public Class SaveTests
             Assert.Equal("Document Cancelled Seccessfully!", dialogs.Messages.Last())
         End Using
         Assert.Equal("1|1|1|ADMIN|1", Scalar("select concat_ws('|',(select min(iscancel) from ictran),(select min(iscancel) from icbatchmast),(select min(iscancel) from gltranlink),cancuser,iscancel) from glmast where cancdate<>''"))
+        Assert.Equal(Format(Now, "yyyy/MM/dd HH"), Left(Scalar("select cancdate from glmast"), 13))
         Using form = OpenForm(linkDoc:=number)
             Assert.True(form.isCancel.Visible)
             Assert.False(form.cmdEdt.Enabled Or form.cmdDel.Enabled Or form.cmdPrvw.Enabled Or form.cmdPrnt.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FailedCancelKeepsTheGlLink()
+        ResetDatabase(Seed.Masters)
+        Using form = SaveReturn(), dialogs As New Dialogs(DialogResult.Yes)
+            exec_sql(dsnCompType, dsnCompStr, "drop table icbatchtran")
+            form.cmdDel.PerformClick()
+            Assert.StartsWith("Cancellation Failed", dialogs.Messages.Last())
+            Assert.Equal("0", Scalar("select max(iscancel) from gltranlink"))
         End Using
     End Sub
 
