@@ -88,16 +88,17 @@ Module ADGLLink
         m_brancode = mBrancode
         mErrMessage = ""
         ' Every row of the voucher is flagged, including rows already cancelled, so the closing
-        ' delete clears them all.
+        ' delete clears them all. INT_ADD and INT_LESS lines are stored as INT, so INT is flagged.
+        Dim mFlagType As String = IIf(m_vochtype = "INT_ADD" Or m_vochtype = "INT_LESS", "INT", m_vochtype)
         mQuery = "update gltran" & sYearTag & " set iscancel=1 "
-        mQuery = mQuery & "Where brancode=" & m_brancode & " and vochtype='" & m_vochtype & "' and vochno='" & m_vochno & "' "
+        mQuery = mQuery & "Where brancode=" & m_brancode & " and vochtype='" & mFlagType & "' and vochno='" & m_vochno & "' "
         mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
         If Len(Trim(mErrMessage)) Then
             MsgBox(mErrMessage & " - " & mQuery)
             Exit Sub
         Else
             mQuery = "update gltranlink" & sYearTag & " set iscancel=1 "
-            mQuery = mQuery & "Where brancode=" & m_brancode & " and vochtype='" & m_vochtype & "' and vochno='" & m_vochno & "' "
+            mQuery = mQuery & "Where brancode=" & m_brancode & " and vochtype='" & mFlagType & "' and vochno='" & m_vochno & "' "
             mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
             If Len(Trim(mErrMessage)) Then
                 MsgBox(mErrMessage & " - " & mQuery)
@@ -190,14 +191,14 @@ Module ADGLLink
                             ' The sign of each cost is dropped before summing, so the line amount
                             ' is never negative. For example, costs of -40 and 60 give 100.
                             mQuery = mQuery & "d.conscode,d.purccode,abs(sum(abs(b.costamnt))),abs(sum(abs(b.costamnt))),'" & mSubject & "','" & mSubject & "',"
-                            mQuery = mQuery & "a.refno,b.tranno,b.itemcode,c.itemdesc,b.qty,b.pctrcode,b.pctrdesc,0 "
+                            mQuery = mQuery & "a.refno,0,'','',0,b.pctrcode,b.pctrdesc,0 "
                             mQuery = mQuery & "From ictran" & sYearTag & " b "
                             mQuery = mQuery & "left join glmast" & sYearTag & " a on a.brancode=b.brancode and a.vochtype=b.vochtype and a.vochno=b.vochno "
                             mQuery = mQuery & "left join icitems" & sYearTag & " c on c.itemcode=b.itemcode "
                             mQuery = mQuery & "left join icitemctrl" & sYearTag & " d on d.ctrlcode=c.ctrlcode "
                             mQuery = mQuery & "where (b.iscancel Is null Or b.iscancel<=0) "
                             mQuery = mQuery & "And b.brancode=" & m_brancode & " and b.vochtype='" & m_vochtype & "' and b.vochno='" & m_vochno & "' "
-                            mQuery = mQuery & "group by b.brancode,b.vochtype,b.vochno,b.vochdate,d.conscode,a.refno,b.pctrcode,b.pctrdesc "
+                            mQuery = mQuery & "group by b.brancode,b.vochtype,b.vochno,b.vochdate,d.conscode,d.purccode,a.refno,b.pctrcode,b.pctrdesc "
                             mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                             If Len(Trim(mErrMessage)) Then
                                 MsgBox(mErrMessage & " - " & mQuery)
@@ -211,14 +212,14 @@ Module ADGLLink
                             mQuery = mQuery & "iscancel) "
                             mQuery = mQuery & "select b.brancode,b.vochtype,b.vochno,b.vochdate,1,"
                             mQuery = mQuery & "d.purccode,d.conscode,abs(sum(abs(b.costamnt))),abs(sum(abs(b.costamnt))),'" & mSubject & "','" & mSubject & "',"
-                            mQuery = mQuery & "a.refno,b.tranno,b.itemcode,c.itemdesc,b.qty,b.pctrcode,b.pctrdesc,0 "
+                            mQuery = mQuery & "a.refno,0,'','',0,b.pctrcode,b.pctrdesc,0 "
                             mQuery = mQuery & "From ictran" & sYearTag & " b "
                             mQuery = mQuery & "left join glmast" & sYearTag & " a on a.brancode=b.brancode and a.vochtype=b.vochtype and a.vochno=b.vochno "
                             mQuery = mQuery & "left join icitems" & sYearTag & " c on c.itemcode=b.itemcode "
                             mQuery = mQuery & "left join icitemctrl" & sYearTag & " d on d.ctrlcode=c.ctrlcode "
                             mQuery = mQuery & "where (b.iscancel Is null Or b.iscancel<=0) "
                             mQuery = mQuery & "And b.brancode=" & m_brancode & " and b.vochtype='" & m_vochtype & "' and b.vochno='" & m_vochno & "' "
-                            mQuery = mQuery & "group by b.brancode,b.vochtype,b.vochno,b.vochdate,d.conscode,a.refno,b.pctrcode,b.pctrdesc "
+                            mQuery = mQuery & "group by b.brancode,b.vochtype,b.vochno,b.vochdate,d.conscode,d.purccode,a.refno,b.pctrcode,b.pctrdesc "
                             mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                             If Len(Trim(mErrMessage)) Then
                                 MsgBox(mErrMessage & " - " & mQuery)
@@ -253,14 +254,14 @@ Module ADGLLink
                         mQuery = mQuery & "iscancel) "
                         mQuery = mQuery & "select b.brancode,b.vochtype,b.vochno,b.vochdate,1,"
                         mQuery = mQuery & "d.conscode,d.purccode,sum(abs(b.costamnt)),sum(abs(b.costamnt)),'" & mSubject & "','" & mSubject & "',"
-                        mQuery = mQuery & "a.refno,b.tranno,b.itemcode,c.itemdesc,b.qty,b.pctrcode,b.pctrdesc,0 "
+                        mQuery = mQuery & "a.refno,0,'','',0,b.pctrcode,b.pctrdesc,0 "
                         mQuery = mQuery & "From ictran" & sYearTag & " b "
                         mQuery = mQuery & "left join glmast" & sYearTag & " a on a.brancode=b.brancode and a.vochtype=b.vochtype and a.vochno=b.vochno "
                         mQuery = mQuery & "left join icitems" & sYearTag & " c on c.itemcode=b.itemcode "
                         mQuery = mQuery & "left join icitemctrl" & sYearTag & " d on d.ctrlcode=c.ctrlcode "
                         mQuery = mQuery & "where (b.iscancel Is null Or b.iscancel<=0) "
                         mQuery = mQuery & "And b.brancode=" & m_brancode & " and b.vochtype='" & m_vochtype & "' and b.vochno='" & m_vochno & "' "
-                        mQuery = mQuery & "group by b.brancode,b.vochtype,b.vochno,b.vochdate,d.conscode,a.refno,b.pctrcode,b.pctrdesc "
+                        mQuery = mQuery & "group by b.brancode,b.vochtype,b.vochno,b.vochdate,d.conscode,d.purccode,a.refno,b.pctrcode,b.pctrdesc "
                         mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                         If Len(Trim(mErrMessage)) Then
                             MsgBox(mErrMessage & " - " & mQuery)
@@ -1149,7 +1150,7 @@ Module ADGLLink
                         mQuery = mQuery & "From HRTran b "
                         mQuery = mQuery & "where (b.iscancel Is null Or b.iscancel<=0) "
                         mQuery = mQuery & "And b.brancode=" & m_brancode & " and b.vochtype='" & m_vochtype & "' and b.vochno='" & m_vochno & "' "
-                        mQuery = mQuery & "group by b.brancode,b.vochtype,b.vochno,b.vochdate,b.empcode,b.corrcode,b.remarks,b.cheqno "
+                        mQuery = mQuery & "group by b.brancode,b.vochtype,b.vochno,b.vochdate,b.empcode,b.corrcode,b.remarks,b.bremarks,b.cheqno "
                         mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                         If Len(Trim(mErrMessage)) Then
                             MsgBox(mErrMessage & " - " & mQuery)
@@ -1174,7 +1175,7 @@ Module ADGLLink
                         mQuery = mQuery & "From HRTran b "
                         mQuery = mQuery & "where (b.iscancel Is null Or b.iscancel<=0) "
                         mQuery = mQuery & "And b.brancode=" & m_brancode & " and b.vochtype='" & m_vochtype & "' and b.vochno='" & m_vochno & "' "
-                        mQuery = mQuery & "group by b.brancode,b.vochtype,b.vochno,b.vochdate,b.empcode,b.corrcode,b.remarks,b.cheqno "
+                        mQuery = mQuery & "group by b.brancode,b.vochtype,b.vochno,b.vochdate,b.empcode,b.corrcode,b.remarks,b.bremarks,b.cheqno "
                         mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                         If Len(Trim(mErrMessage)) Then
                             MsgBox(mErrMessage & " - " & mQuery)
