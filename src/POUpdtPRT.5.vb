@@ -84,9 +84,10 @@ Partial Public Class POUpdtPRT
     Private Sub DataGridView1_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
         If AddMode >= 1 Then
             With DataGridView1
-                If (DataGridView1.Rows.Count) >= 1 Then
+                If (DataGridView1.Rows.Count) >= 1 And e.RowIndex >= 0 Then
                     ' Clicking the H_LOCACODE or H_ITEMCODE column opens the lookup for the code
-                    ' on the same row. F2 does the same on the code column itself.
+                    ' on the same row; a header click (row -1) opens none. F2 does the same on the
+                    ' code column itself.
                     If UCase(DataGridView1.Columns(.CurrentCell.ColumnIndex).Name) = "H_LOCACODE" Then
                         ' The value picked is written into the cell before it is checked against
                         ' the database.

@@ -189,12 +189,14 @@ Partial Public Class POUpdtPRT
         Dim frmReport As New ShowReport
         With frmReport
             .CrystalReportViewer1.ReportSource = oDS
-            ' 1 opens the viewer. Any other value prints directly and the viewer form is never
-            ' shown.
+            ' 1 opens the viewer. Any other value prints directly, and the viewer form is never
+            ' shown but disposed with the report after printing.
             If destout = 1 Then
                 .Show()
             Else
                 .CrystalReportViewer1.PrintReport()
+                .Dispose()
+                oDS.Dispose()
             End If
         End With
     End Sub
@@ -218,8 +220,8 @@ Partial Public Class POUpdtPRT
         sbCustomers.Append("<body>")
 
         sbCustomers.Append("<br />")
-        ' Values are inserted into the markup as they stand.
-        sbCustomers.Append("<center><h1>" & scompnameprint & "</center></h1>")
+        ' Text values are HTML-encoded before they go into the markup.
+        sbCustomers.Append("<center><h1>" & System.Net.WebUtility.HtmlEncode(scompnameprint) & "</center></h1>")
         sbCustomers.Append("<center><h3>Quotation</center></h3>")
         sbCustomers.Append("</p>")
         sbCustomers.Append("</p>")
@@ -228,11 +230,11 @@ Partial Public Class POUpdtPRT
         sbCustomers.Append("<tr align='left' valign='top'>")
         sbCustomers.Append("<td width='90px' align='left' valign='top'>Customer :</td>")
         sbCustomers.Append("<td width='400px' align='left' valign='top' style='border: solid 1px blue;'>")
-        sbCustomers.Append(corrcode.Text)
+        sbCustomers.Append(System.Net.WebUtility.HtmlEncode(corrcode.Text))
         sbCustomers.Append("</td>")
         sbCustomers.Append("<td width='90px' align='left' valign='top'>Quotation :</td>")
         sbCustomers.Append("<td width='120px' align='left' valign='top' style='border: solid 1px blue;'>")
-        sbCustomers.Append(vochtype.Text + " - " + vochno.Text)
+        sbCustomers.Append(System.Net.WebUtility.HtmlEncode(vochtype.Text + " - " + vochno.Text))
         sbCustomers.Append("</td>")
         sbCustomers.Append("<td width='90px' align='right' valign='top'>Date :</td>")
         sbCustomers.Append("<td width='120px' align='left' valign='top' style='border: solid 1px blue;'>")
@@ -244,7 +246,7 @@ Partial Public Class POUpdtPRT
         sbCustomers.Append("<tr align='left' valign='top'>")
         sbCustomers.Append("<td width='90px' align='left' valign='top'>Name :</td>")
         sbCustomers.Append("<td width='400px' align='left' valign='top' style='border: solid 1px blue;'>")
-        sbCustomers.Append(prtyname.Text)
+        sbCustomers.Append(System.Net.WebUtility.HtmlEncode(prtyname.Text))
         sbCustomers.Append("</td>")
         sbCustomers.Append("</tr>")
         sbCustomers.Append("<tr align='left' valign='top'>")
@@ -255,7 +257,7 @@ Partial Public Class POUpdtPRT
         sbCustomers.Append("<tr align='left' valign='top'>")
         sbCustomers.Append("<td width='90px' align='left' valign='top'>Contact # :</td>")
         sbCustomers.Append("<td width='400px' align='left' valign='top' style='border: solid 1px blue;'>")
-        sbCustomers.Append(telno.Text)
+        sbCustomers.Append(System.Net.WebUtility.HtmlEncode(telno.Text))
         sbCustomers.Append("</td>")
         sbCustomers.Append("</tr>")
         sbCustomers.Append("</table>")
@@ -336,8 +338,11 @@ Partial Public Class POUpdtPRT
             sbCustomers.Append(dtTable.Rows(i)("itemcode"))
             sbCustomers.Append("</td>")
             sbCustomers.Append("<td align='left' valign='top' style='border: solid 1px blue;'>")
-            sbCustomers.Append(dtTable.Rows(i)("itemdesc"))
-            sbCustomers.Append(dtTable.Rows(i)("itembrand"))
+            sbCustomers.Append(System.Net.WebUtility.HtmlEncode(Convert.ToString(dtTable.Rows(i)("itemdesc"))))
+            sbCustomers.Append(System.Net.WebUtility.HtmlEncode(Convert.ToString(dtTable.Rows(i)("itembrand"))))
+            sbCustomers.Append("</td>")
+            ' The Picture column has no image to show, so its cell stays empty.
+            sbCustomers.Append("<td align='center' valign='top' style='border: solid 1px blue;'>")
             sbCustomers.Append("</td>")
 
             sbCustomers.Append("<td align='right' valign='top' style='border: solid 1px blue;'>")

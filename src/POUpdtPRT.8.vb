@@ -8,6 +8,7 @@ Partial Public Class POUpdtPRT
             Dim sPORs, sVochType As String
             With frmFind
                 .ShowDialog()
+                .Dispose()
             End With
             sPORs = ""
             sVochType = "POR"
