@@ -34,13 +34,13 @@ Public Class POFindPORs
         Return MyBase.ProcessCmdKey(msg, keyData)
     End Function
 
-    Private Sub GLTranlist_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub POFindPORs_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' With every filter box empty, the first load lists all open POR documents.
         Find_Now()
 
     End Sub
 
-    Private Sub GLTranlist_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+    Private Sub POFindPORs_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
         Me.Cursor = Cursors.Default
     End Sub
 
@@ -163,8 +163,8 @@ Public Class POFindPORs
             .DefaultCellStyle.BackColor = Color.WhiteSmoke
         End With
 
-        Dim SCustCode As New DataGridViewTextBoxColumn()
-        With SCustCode
+        Dim SVendorName As New DataGridViewTextBoxColumn()
+        With SVendorName
             .HeaderText = "VendorName"
             .ValueType = GetType(String)
             .Name = "VendorName"
@@ -238,7 +238,7 @@ Public Class POFindPORs
             .Columns.Add(SPONum)
             .Columns.Add(Sdate)
             .Columns.Add(SVendorCode)
-            .Columns.Add(SCustCode)
+            .Columns.Add(SVendorName)
             .Columns.Add(sItemC)
             .Columns.Add(sItemD)
             .Columns.Add(sPORQty)

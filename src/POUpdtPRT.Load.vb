@@ -100,7 +100,7 @@ Partial Public Class POUpdtPRT
 
     End Function
 
-    Private Sub OEUpdtSLS_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub POUpdtPRT_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Dim assemblyName As String = ""
         Dim tmpDLLName = Me.[GetType]().Assembly.GetName().Name
         tmpDLLName &= ".dll"
