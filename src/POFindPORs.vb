@@ -14,7 +14,7 @@ Public Class POFindPORs
 
             ' The runtime type name is compared, so a control subclass with a different name falls
             ' through to the base handling.
-            Dim ctrlname = Me.ActiveControl.GetType().Name.Trim().ToString().ToUpper()
+            Dim ctrlname = Me.ActiveControl.GetType().Name.Trim().ToUpper()
 
             If ctrlname = "TextBox".ToUpper Then
                 System.Windows.Forms.SendKeys.Send("{tab}")
@@ -102,7 +102,6 @@ Public Class POFindPORs
         End If
         mFindQuery &= "order by a.vochno,b.tranno "
 
-        dtFindHelpData = New DataTable("FindHelpData")
         dtFindHelpData = getdata(dsnCompType, dsnCompStr, mFindQuery)
 
         Dim SCselected As New DataGridViewCheckBoxColumn
@@ -293,7 +292,6 @@ Public Class POFindPORs
 
     Private Sub FindGrid_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles FindGrid.CellValueChanged
         Dim tmpFG As DataGridView = CType(sender, DataGridView)
-        Dim tmpFGData = tmpFG.Rows(e.RowIndex).DataBoundItem
         ' Ticking or unticking a row keeps SelectedPOs as a comma list of document numbers, e.g.
         ' ticking 100 then 200 gives "100,200". Ticks are only kept in this text, because every
         ' search reloads the grid with Selected = 0.
@@ -304,8 +302,6 @@ Public Class POFindPORs
             If IsDBNull(tmpFG.CurrentRow.Cells("Selected").Value) Then
                 SelectedPOs.Text = String.Join(",", Split(Trim(SelectedPOs.Text), ",").Where(Function(s) s <> sPONUmber))
             Else
-                Dim chckvalue As VariantType = CInt(tmpFG.CurrentRow.Cells("Selected").Value)
-
                 ' The check box is bound to a numeric column, so any value of 1 or more counts as
                 ' ticked.
                 If Val(tmpFG.CurrentRow.Cells("Selected").Value) >= 1 Then

@@ -196,7 +196,7 @@ Partial Public Class POUpdtPRT
                                 ' qty is qtyc times packsize plus qtyp. For example, qtyc 3,
                                 ' packsize 12 and qtyp 5 give qty 41. packsize must already hold
                                 ' this item's value, so it is set above before this line.
-                                DataGridView1.CurrentRow.Cells.Item("qty").Value = CDbl(Val(DataGridView1.CurrentRow.Cells.Item("qtyc").Value) * Val(DataGridView1.CurrentRow.Cells.Item("packsize").Value) + Val(DataGridView1.CurrentRow.Cells.Item("qtyp").Value))
+                                DataGridView1.CurrentRow.Cells.Item("qty").Value = Val(DataGridView1.CurrentRow.Cells.Item("qtyc").Value) * Val(DataGridView1.CurrentRow.Cells.Item("packsize").Value) + Val(DataGridView1.CurrentRow.Cells.Item("qtyp").Value)
                                 DataGridView1.CurrentRow.Cells.Item("rate").Value = mRate
                                 ' amount is rounded to 2 decimals. For example, qty 41 at rate 2.5
                                 ' gives 102.5.
@@ -206,16 +206,16 @@ Partial Public Class POUpdtPRT
                                 ' amount 102.5 at discpct 10 gives 10.25, which rounds to 10.
                                 ' discpct is kept from the row and is not reset by the item
                                 ' lookup.
-                                DataGridView1.CurrentRow.Cells.Item("discamnt").Value = Math.Round(CDbl(Val(DataGridView1.CurrentRow.Cells.Item("amount").Value) * calcDiv(Val(DataGridView1.CurrentRow.Cells.Item("discpct").Value), 100)), 0)
+                                DataGridView1.CurrentRow.Cells.Item("discamnt").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells.Item("amount").Value) * calcDiv(Val(DataGridView1.CurrentRow.Cells.Item("discpct").Value), 100), 0)
 
                                 ' Sales tax is charged on the amount after discount, so discamnt
                                 ' must be worked out first. For example, (102.5 - 10) at 17
                                 ' percent gives 15.725, which rounds to 16.
-                                DataGridView1.CurrentRow.Cells.Item("staxamnt").Value = Math.Round(CDbl((Val(DataGridView1.CurrentRow.Cells.Item("amount").Value) - Val(DataGridView1.CurrentRow.Cells.Item("discamnt").Value)) * calcDiv(Val(DataGridView1.CurrentRow.Cells.Item("staxpct").Value), 100)), 0)
+                                DataGridView1.CurrentRow.Cells.Item("staxamnt").Value = Math.Round((Val(DataGridView1.CurrentRow.Cells.Item("amount").Value) - Val(DataGridView1.CurrentRow.Cells.Item("discamnt").Value)) * calcDiv(Val(DataGridView1.CurrentRow.Cells.Item("staxpct").Value), 100), 0)
 
                                 ' netamnt is amount minus discount plus tax, rounded to 2
                                 ' decimals. For example, 102.5 - 10 + 16 gives 108.5.
-                                DataGridView1.CurrentRow.Cells.Item("netamnt").Value = Math.Round(CDbl(Val(DataGridView1.CurrentRow.Cells.Item("amount").Value) - Val(DataGridView1.CurrentRow.Cells.Item("discamnt").Value) + Val(DataGridView1.CurrentRow.Cells.Item("staxamnt").Value)), 2)
+                                DataGridView1.CurrentRow.Cells.Item("netamnt").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells.Item("amount").Value) - Val(DataGridView1.CurrentRow.Cells.Item("discamnt").Value) + Val(DataGridView1.CurrentRow.Cells.Item("staxamnt").Value), 2)
 
                             End If
                         End If

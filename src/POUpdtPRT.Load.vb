@@ -48,7 +48,7 @@ Partial Public Class POUpdtPRT
             Case Keys.Enter
                 ' This matches the exact runtime type name in upper case, so a control derived
                 ' from TextBox or ComboBox under another class name falls to Case Else.
-                Dim cntlName As String = Me.ActiveControl.GetType().Name.Trim().ToString().ToUpper()
+                Dim cntlName As String = Me.ActiveControl.GetType().Name.Trim().ToUpper()
 
                 Select Case (cntlName)
                     Case "NumericUpDown".ToUpper()
@@ -127,7 +127,7 @@ Partial Public Class POUpdtPRT
 
         vochtype.Text = sFormpara
 
-        mCurrDate = Format(Date.Now, sDTDefaultFMT).ToString
+        mCurrDate = Format(Date.Now, sDTDefaultFMT)
 
         Me.KeyPreview = True
 
@@ -156,8 +156,7 @@ Partial Public Class POUpdtPRT
     End Sub
 
     Private Sub BindLocations()
-        Dim locationTable As New DataTable()
-        locationTable = GetLocations()
+        Dim locationTable As DataTable = GetLocations()
 
         locadesc.DisplayMember = "locadesc"
         locadesc.ValueMember = "locacode"
@@ -235,7 +234,7 @@ Partial Public Class POUpdtPRT
             If CurRec <= 0 Then
                 If AddMode = VariantType.Null Then  'add at start
                     vochno.Text = "**NEW**"
-                    vochdate.Value = Format(mCurrDate, sDTDefaultFMT).ToString
+                    vochdate.Value = Format(mCurrDate, sDTDefaultFMT)
                 End If
             Else
                 If Len(Trim(vochno.Text)) <> 0 Then
@@ -257,7 +256,7 @@ Partial Public Class POUpdtPRT
                         If IsDBNull(SqlDtTable.Rows(0).Item("vochdate")) Then
                         Else
                             ' A null date keeps whatever the picker already shows.
-                            vochdate.Value = Format(SqlDtTable.Rows(0).Item("vochdate"), sDTDefaultFMT).ToString
+                            vochdate.Value = Format(SqlDtTable.Rows(0).Item("vochdate"), sDTDefaultFMT)
                         End If
 
                         If IsDBNull(SqlDtTable.Rows(0).Item("corrcode")) Then

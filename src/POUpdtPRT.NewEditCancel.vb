@@ -1,7 +1,4 @@
 Imports MySql.Data.MySqlClient
-Imports iTextSharp.text
-Imports iTextSharp.text.pdf
-Imports iTextSharp.text.html
 
 Partial Public Class POUpdtPRT
     Inherits System.Windows.Forms.Form

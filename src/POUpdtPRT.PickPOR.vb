@@ -10,7 +10,6 @@ Partial Public Class POUpdtPRT
                 .ShowDialog()
                 .Dispose()
             End With
-            sPORs = ""
             sVochType = "POR"
             sPORs = DLLModule.sPORNumbers
             If Len(Trim(sPORs)) > 0 Then
@@ -44,7 +43,7 @@ Partial Public Class POUpdtPRT
                         isCancel.Visible = CBool(IIf(Val(dt.Rows(0)("iscancel")) <= 0, False, True))
                     End If
                     If Not IsDBNull(dt.Rows(0)("vochdate")) Then
-                        vochdate.Value = CDate(Format(dt.Rows(0)("vochdate"), DLLModule.sDTDefaultFMT).ToString())
+                        vochdate.Value = CDate(Format(dt.Rows(0)("vochdate"), DLLModule.sDTDefaultFMT))
                     End If
                     If IsDBNull(dt.Rows(0)("corrcode")) Then
                         corrcode.Text = ""

@@ -70,13 +70,6 @@ Partial Public Class POUpdtPRT
         misErrors = VariantType.Empty
         mErrMessage = ""
 
-        Dim mcurrdateyyyyMMdd As String
-        mcurrdateyyyyMMdd = Format(vochdate.Value, "yyyyMMdd")
-
-        txtMessage.Text = ""
-        misErrors = VariantType.Empty
-        mErrMessage = ""
-
 
         '**************************************************
         'check and fix seqno
@@ -109,7 +102,7 @@ Partial Public Class POUpdtPRT
 
         If Len(Trim(mErrMessage)) <= 0 Then
             mQuery = "Update glmast" & sYearTag & " Set "
-            mQuery = mQuery & "vochdate='" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
+            mQuery = mQuery & "vochdate='" & Format(vochdate.Value, "yyyy/MM/dd") & "',"
             mQuery = mQuery & "locacode=" & Val(locacode.Text) & ","
             mQuery = mQuery & "locadesc='" & Trim(SqlText(locadesc.Text)) & "',"
             mQuery = mQuery & "locaprefix='" & SqlText(locaprefix.Text) & "',"
@@ -152,7 +145,6 @@ Partial Public Class POUpdtPRT
         Dim sSq As String = ""
         Dim sValues As New List(Of Object) From {vochno.Text}
 
-        sSq = ""
         If Len(Trim(mErrMessage)) <= 0 Then
             mtranno = 0
             For i As Integer = 0 To DataGridView1.Rows.Count - 1
@@ -211,7 +203,7 @@ Partial Public Class POUpdtPRT
                                 sSq = sSq & "iscancel) "
                                 sSq = sSq & "Values(" & Val(brancode.Text) & ",'" & vochtype.Text & "',@p0,"
                                 sSq = sSq & mtranno & ","
-                                sSq = sSq & "'" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
+                                sSq = sSq & "'" & Format(vochdate.Value, "yyyy/MM/dd") & "',"
 
                                 sSq = sSq & Val(locacode.Text) & ","
                                 If IsDBNull(DataGridView1.Rows(i).Cells("itemcode").Value) Then

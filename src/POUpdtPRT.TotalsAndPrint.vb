@@ -31,7 +31,7 @@ Partial Public Class POUpdtPRT
         ' Rows.Count includes the new-row placeholder when the grid allows adding. Its empty cells
         ' add nothing, but it is still counted in mtranno.
         Dim n As Integer = DataGridView1.Rows.Count - 1
-        For i As Integer = 0 To n Step +1
+        For i As Integer = 0 To n
             mtranno = mtranno + 1
             ' Each running total goes through its text box and is read back with Val every pass.
             ' Val only accepts '.' as the decimal point and stops at the first character it can't
@@ -167,8 +167,7 @@ Partial Public Class POUpdtPRT
         mQuery = mQuery & "and a.vochno='" & Replace(vochno.Text, "'", "''") & "' "
         ' Ordered by tranno so report lines follow the entry sequence.
         mQuery = mQuery & "order by b.tranno"
-        Dim dtTable As New DataTable("RptTable")
-        dtTable = getdata(dsnCompType, dsnCompStr, mQuery)
+        Dim dtTable As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
         ' The cursor is reset before the message so it doesn't stay busy while the box is open.
         If dtTable.Rows.Count <= 0 Then
             Me.Cursor = Cursors.Default
@@ -265,13 +264,6 @@ Partial Public Class POUpdtPRT
         sbHtml.Append("<table width='100%' align='center' border='1px' cellpadding='5' cellspacing='0' ")
         sbHtml.Append("style='border: solid 1px Silver; font-size: x-small;'>")
 
-        Dim mColList As String = ""
-        mColList = "TRANNO,ITEMCODE,ITEMDESC,ITEMBRAND,qtydsp"
-        mColList = UCase(mColList)
-        Dim mHideCol As String = ""
-        mHideCol = "TRANNO,qtydsp"
-        mHideCol = UCase(mHideCol)
-
         sbHtml.Append("<tr align='center' valign='top'>")
         sbHtml.Append("<td align='center' valign='top' style='border: solid 1px blue;'>")
         sbHtml.Append("<strong>")
@@ -327,7 +319,7 @@ Partial Public Class POUpdtPRT
         sbHtml.Append("</tr>")
 
         Dim n As Integer = dtTable.Rows.Count - 1
-        For i As Integer = 0 To n Step +1
+        For i As Integer = 0 To n
             sbHtml.Append("<tr align='left' valign='top'>")
             sbHtml.Append("<td align='right' valign='top' style='border: solid 1px blue;'>")
             ' A DBNull field appends as an empty string, so a null value leaves an empty cell.
