@@ -101,17 +101,17 @@ Partial Public Class POUpdtPRT
     End Function
 
     Private Sub POUpdtPRT_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
-        Dim assemblyName As String = ""
+        Dim releaseLabel As String = ""
         Dim tmpDLLName = Me.[GetType]().Assembly.GetName().Name
         tmpDLLName &= ".dll"
 
         If IO.File.Exists(sComponentPath & "\" & tmpDLLName) Then
             ' The release label is the DLL's last write time as text. It stays empty when the file
             ' is not in sComponentPath.
-            assemblyName = IO.File.GetLastWriteTime(sComponentPath & "\" & tmpDLLName)
+            releaseLabel = IO.File.GetLastWriteTime(sComponentPath & "\" & tmpDLLName)
         End If
 
-        Text = sMenudesc & " @ " & sCompName & " (" & sUserId & ")" & " Rel. " & assemblyName
+        Text = sMenudesc & " @ " & sCompName & " (" & sUserId & ")" & " Rel. " & releaseLabel
 
         ' Each character of sAccess is one flag in the order add, edit, delete, print. For
         ' example, "1101" allows all but delete. A position past the end of the string reads as ""
