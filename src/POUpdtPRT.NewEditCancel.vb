@@ -173,9 +173,7 @@ Partial Public Class POUpdtPRT
     Private Sub cmdDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDel.Click
         TabControl1.SelectedTab = TabPage1
         If AddMode = VariantType.Empty Then
-            Dim voCancDate As Date
             Dim rst As Object
-            voCancDate = vochdate.Value
             If misErrors > 0 Then Exit Sub
             rst = MsgBox("Are You Sure, Cancel this document ?", MsgBoxStyle.YesNo, "Question")
             If rst = MsgBoxResult.Yes Then

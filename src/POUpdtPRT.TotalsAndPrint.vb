@@ -64,7 +64,6 @@ Partial Public Class POUpdtPRT
     End Sub
 
     Private Sub ShowStock()
-        Dim cnt As Integer = 0
         ' Stock per branch and store is the sum of qty times drcrsign. A null in either field
         ' counts as zero, so such a row adds nothing.
         mQuery = "select a.brancode,a.locacode,b.LocaDesc as StoreName,sum(isnull(a.qty,0)*isnull(a.drcrsign,0)) as Stock "
